@@ -81,8 +81,13 @@ Public Class PanelTests
         With panel.m_objectwrp
             .padding_left = 10 : .padding_top = 5 : .padding_right = 10 : .padding_bottom = 5
         End With
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
-        Assert.Equal({"#p {width:180px;height:90px;padding:5px 10px 5px 10px;opacity:0.5;filter:alpha(opacity=50);background-color:#FF0000;}"}, Css(panel))
+        Try
+            Assert.Equal({"#p {width:180px;height:90px;padding:5px 10px 5px 10px;opacity:0.5;filter:alpha(opacity=50);background-color:#FF0000;}"}, Css(panel))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         panel.m_objectwrp.autoheight = True
         Assert.Equal({"#p {width:180px;height:100px;padding:5px 10px 5px 10px;opacity:0.5;filter:alpha(opacity=50);background-color:#FF0000;}"}, Css(panel))
     End Sub
