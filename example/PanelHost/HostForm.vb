@@ -156,8 +156,9 @@ Public Class HostForm
 
     Private Sub Open()
         Dim fio As New KernFileIO.KernFileIO(m_project, False)
+        Dim marker As String = New OBJPanel().SetPageMarkerTag()
         Dim tag As String = "", name As String = "", parent As String = ""
-        While fio.LoadStringW(tag) AndAlso tag = New OBJPanel().SetPageMarkerTag() AndAlso fio.LoadStringW(name) AndAlso fio.LoadStringW(parent)
+        While fio.LoadStringW(tag) AndAlso tag = marker AndAlso fio.LoadStringW(name) AndAlso fio.LoadStringW(parent)
             Dim parentPanel As OBJPanel = m_list.Items.Cast(Of OBJPanel).FirstOrDefault(Function(p) p.ObjectName = parent)
             Dim panel As OBJPanel = NewPanel(If(parentPanel?.m_objectwrp, m_root), name)
             panel.Load(fio)
@@ -189,10 +190,10 @@ Public Class HostForm
 
     Private Sub ExportLayout(ByVal fio As KernFileIO.KernFileIO, ByVal parent As CLMObject)
         For Each obj As CLMObject In parent.Children
-            Dim tab As Integer = 0
-            PanelOf(obj).ExportHTMLLayoutObjectPre(fio, "", "", "", obj.objectname, tab)
+            Dim panel As OBJPanel = PanelOf(obj), tab As Integer = 0
+            panel.ExportHTMLLayoutObjectPre(fio, "", "", "", obj.objectname, tab)
             ExportLayout(fio, obj)
-            PanelOf(obj).ExportHTMLLayoutObjectNext(fio, "", tab)
+            panel.ExportHTMLLayoutObjectNext(fio, "", tab)
         Next
     End Sub
 End Class
