@@ -92,21 +92,27 @@ Public Class OBJPanel
             Dim dotpen As New Pen(Color.Black, 1)
             dotpen.DashStyle = Drawing2D.DashStyle.Dash
             graf.DrawRectangle(dotpen, xi, yi, wi - 1, hi - 1)
+            dotpen.Dispose()
             ' cadre pointillé contraste
             dotpen = New Pen(Color.Black, 1)
             dotpen.DashStyle = Drawing2D.DashStyle.Dash
             graf.DrawRectangle(dotpen, xi + 1, yi + 1, wi - 3, hi - 3)
+            dotpen.Dispose()
             ' cadre pointillé contraste
             dotpen = New Pen(Color.White, 1)
             dotpen.DashStyle = Drawing2D.DashStyle.Dash
             graf.DrawRectangle(dotpen, xi + 2, yi + 2, wi - 5, hi - 5)
+            dotpen.Dispose()
             ' cadre pointillé contraste
             dotpen = New Pen(Color.White, 1)
             dotpen.DashStyle = Drawing2D.DashStyle.Dash
             graf.DrawRectangle(dotpen, xi + 3, yi + 3, wi - 7, hi - 7)
+            dotpen.Dispose()
         Else
             ' v, b and a are used as the red, green and blue channels.
-            graf.FillRectangle(New SolidBrush(Color.FromArgb(alpha, v, b, a)), xi, yi, wi, hi)
+            Using brush As New SolidBrush(Color.FromArgb(alpha, v, b, a))
+                graf.FillRectangle(brush, xi, yi, wi, hi)
+            End Using
         End If
     End Sub
     Public Overrides Sub DrawThumbnail(ByVal graf As Graphics, ByVal wi As Integer, ByVal hi As Integer)
