@@ -74,16 +74,16 @@ Public Class OBJPanel
     End Function
 
     Public Overrides Sub Draw(ByVal graf As Graphics, ByVal xi As Integer, ByVal yi As Integer, ByVal wi As Integer, ByVal hi As Integer)
-        Dim r As Double
-        Dim v As Integer
-        Dim b As Integer
-        Dim a As Integer
+        Dim alphaRatio As Double
+        Dim red As Integer
+        Dim green As Integer
+        Dim blue As Integer
         Dim dummy As Integer
         Dim alpha As Integer
 
         ' impose un calcul de l'alpha chanel pour forcer l'encodage correct de l'alpha
-        m_kernel.FindColorInPalette(m_BackgroundColor, r, v, b, a, dummy, -1)
-        alpha = CInt(r * 255)
+        m_kernel.FindColorInPalette(m_BackgroundColor, alphaRatio, red, green, blue, dummy, -1)
+        alpha = CInt(alphaRatio * 255)
 
         ' A transparent panel would be invisible in the editor. Black and white dashed frames keep
         ' it visible on any background.
@@ -109,8 +109,7 @@ Public Class OBJPanel
             graf.DrawRectangle(dotpen, xi + 3, yi + 3, wi - 7, hi - 7)
             dotpen.Dispose()
         Else
-            ' v, b and a are used as the red, green and blue channels.
-            Using brush As New SolidBrush(Color.FromArgb(alpha, v, b, a))
+            Using brush As New SolidBrush(Color.FromArgb(alpha, red, green, blue))
                 graf.FillRectangle(brush, xi, yi, wi, hi)
             End Using
         End If
@@ -143,28 +142,28 @@ Public Class OBJPanel
             strCSSObj = strCSSObj.Replace("height:" & h2, "height:" & (h2 - padding_h))
         End If
 
-        Dim r As Double
+        Dim alphaRatio As Double
 
-        Dim v As Integer
-        Dim b As Integer
-        Dim a As Integer
+        Dim red As Integer
+        Dim green As Integer
+        Dim blue As Integer
         Dim dummy As Integer
 
         ' impose un calcul de l'alpha chanel pour forcer l'encodage correct de l'alpha
-        m_kernel.FindColorInPalette(m_BackgroundColor, r, v, b, a, dummy, -1)
+        m_kernel.FindColorInPalette(m_BackgroundColor, alphaRatio, red, green, blue, dummy, -1)
         Dim opacity As Integer
 
-        ' r holds the alpha as a fraction from 0 to 1. With r=0.5 the output is
+        ' alphaRatio holds the alpha as a fraction from 0 to 1. With alphaRatio=0.5 the output is
         ' "opacity:0.5;filter:alpha(opacity=50);background-color:#" plus the hex colour.
-        opacity = CInt(r * 100)
+        opacity = CInt(alphaRatio * 100)
         ' Some cultures format decimals with a comma, which CSS would reject. Each channel is
         ' padded to two hex digits, so 10 becomes "0A".
-        Dim strColor As String = "opacity:" & Replace(Format(r, "0.##"), ",", ".") & ";filter:alpha(opacity=" & opacity & ");background-color:#" & Right("00" & Hex(v), 2) & Right("00" & Hex(b), 2) & Right("00" & Hex(a), 2) & ";"
+        Dim strColor As String = "opacity:" & Replace(Format(alphaRatio, "0.##"), ",", ".") & ";filter:alpha(opacity=" & opacity & ");background-color:#" & Right("00" & Hex(red), 2) & Right("00" & Hex(green), 2) & Right("00" & Hex(blue), 2) & ";"
 
         ' A fully transparent colour writes no background. A fully opaque colour writes the colour
         ' without any opacity rules.
         If opacity = 0 Then strColor = ""
-        If opacity = 100 Then strColor = "background-color:#" & Right("00" & Hex(v), 2) & Right("00" & Hex(b), 2) & Right("00" & Hex(a), 2) & ";"
+        If opacity = 100 Then strColor = "background-color:#" & Right("00" & Hex(red), 2) & Right("00" & Hex(green), 2) & Right("00" & Hex(blue), 2) & ";"
 
         ' When a frame string is given, nothing is written here, but the call still returns True.
         If strCSSFrame.Count <= 0 Then ' export direct CSS
