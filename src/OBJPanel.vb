@@ -124,13 +124,13 @@ Public Class OBJPanel
         Dim h2 As Integer = m_objectwrp.h
 
 
-        Dim p_top, p_leftwidth, p_rightbottom, p_left As Integer
+        Dim p_left, p_top, p_right, p_bottom As Integer
 
-        p_top = 0 : p_leftwidth = 0 : p_rightbottom = 0 : p_left = 0
-        GetPadding(p_top, p_leftwidth, p_rightbottom, p_left)
+        p_left = 0 : p_top = 0 : p_right = 0 : p_bottom = 0
+        GetPadding(p_left, p_top, p_right, p_bottom)
 
-        Dim padding_w As Integer = (p_top + p_rightbottom)
-        Dim padding_h As Integer = (p_leftwidth + p_left)
+        Dim padding_w As Integer = (p_left + p_right)
+        Dim padding_h As Integer = (p_top + p_bottom)
 
         ' CSS adds padding to the box size, so the padding total is taken off the exported size.
         ' With w2=200 and a total of 20, "width:200" becomes "width:180".
