@@ -166,7 +166,7 @@ Public Class OBJPanel
         If opacity = 100 Then strColor = "background-color:#" & Right("00" & Hex(red), 2) & Right("00" & Hex(green), 2) & Right("00" & Hex(blue), 2) & ";"
 
         ' When a frame string is given, nothing is written here, but the call still returns True.
-        If strCSSFrame.Count <= 0 Then ' export direct CSS
+        If strCSSFrame.Length = 0 Then ' export direct CSS
             strCSSObj = strCSSObj.Replace("}", GetPaddingCSSString() & "}")
             ' export via
             If m_objectwrp.ChildCount = 0 Then
