@@ -14,15 +14,15 @@ Partial Public Class TabPanel
         m_panel = objmanage
         m_objwrp = obj
 
-        Dim a() As String
-        Dim b As String
+        Dim langParts() As String
+        Dim appLanguage As String
         m_objwrp.GetKernel(m_kernel)
-        m_kernel.GetAppliactionLanguage(b)
+        m_kernel.GetAppliactionLanguage(appLanguage)
         ' The language needs a hyphen: "fr-FR" gives lang "fr" and slang "FR"; without one,
-        ' a(1) is out of range.
-        a = b.Split("-"c)
-        lang = a(0)
-        slang = a(1)
+        ' langParts(1) is out of range.
+        langParts = appLanguage.Split("-"c)
+        lang = langParts(0)
+        slang = langParts(1)
 
         '  Appel requis par le Concepteur Windows Form.
         InitializeComponent()
@@ -45,7 +45,7 @@ Partial Public Class TabPanel
         UcLibBackgroundColor.Couleur = m_panel.m_BackgroundColor
     End Sub
 
-    Private Sub UcLibBodyGradientColor1_SettingChanged() Handles UcLibBackgroundColor.SettingChanged
+    Private Sub UcLibBackgroundColor_SettingChanged() Handles UcLibBackgroundColor.SettingChanged
         ' Changes raised before Init finishes are ignored, so filling the picker adds no undo
         ' step.
         If Not m_blnInitDone Then
