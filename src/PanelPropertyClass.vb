@@ -23,9 +23,8 @@ Public Class PanelPropertyClass
             Return m_object.autoheight
         End Get
         Set(ByVal Value As Boolean)
-            Dim strObjName As String = m_object.objectname
             ' The undo entry is pushed before the assignment so that it keeps the previous value.
-            m_kernel.PushUndoPropertyBoolean(strObjName, "autoheight", m_object.autoheight, True)
+            m_kernel.PushUndoPropertyBoolean(m_object.objectname, "autoheight", m_object.autoheight, True)
             ' Errors from the assignment or the relayout are swallowed, so the grid never shows an
             ' exception.
             Try
@@ -45,8 +44,7 @@ Public Class PanelPropertyClass
             Return m_object.min_height
         End Get
         Set(ByVal Value As String)
-            Dim strObjName As String = m_object.objectname
-            m_kernel.PushUndoPropertyLong(strObjName, "min_height", m_object.min_height, True)
+            m_kernel.PushUndoPropertyLong(m_object.objectname, "min_height", m_object.min_height, True)
             Try
                 m_object.min_height = Value
                 m_kernel.PlaceFloatingBoxs()
@@ -73,7 +71,7 @@ Public Class PanelPropertyClass
     <ComponentModel.Browsable(True)> _
     Public Overrides Property Padding_Left() As Integer
         Get
-            Return (MyBase.Padding_Left)
+            Return MyBase.Padding_Left
         End Get
         Set(ByVal value As Integer)
             MyBase.Padding_Left = value
@@ -84,7 +82,7 @@ Public Class PanelPropertyClass
     <LMWebCreatorKernelRes9.GlobalizedCategoryAttribute("CAT_OPTIONS")> _
     Public Overrides Property Padding_Top() As Integer
         Get
-            Return (MyBase.Padding_Top)
+            Return MyBase.Padding_Top
         End Get
         Set(ByVal value As Integer)
             MyBase.Padding_Top = value
@@ -95,7 +93,7 @@ Public Class PanelPropertyClass
     <LMWebCreatorKernelRes9.GlobalizedCategoryAttribute("CAT_OPTIONS")> _
     Public Overrides Property Padding_Right() As Integer
         Get
-            Return (MyBase.Padding_Right)
+            Return MyBase.Padding_Right
         End Get
         Set(ByVal value As Integer)
             MyBase.Padding_Right = value
